@@ -33,10 +33,10 @@ Public Class FrmSyoring
     End Sub
 
     Private Sub FrmSyoring_Load(sender As System.Object, e As System.EventArgs) Handles Me.Load
-
+        Me.BeginInvoke(New EventHandler(AddressOf FrmSyoring_Shown), sender, e)
     End Sub
 
-    Private Sub FrmSyoring_Shown(sender As System.Object, e As System.EventArgs) Handles Me.Shown
+    Private Sub FrmSyoring_Shown(sender As System.Object, e As System.EventArgs)
 
         pbrsyori.Maximum = 100
         pbrsyori.Value = 10

@@ -544,6 +544,7 @@ Partial Public Class mFrmSY0761
             ' including an automatic run started from the dialog's Shown event.
             .ShowDialog()
 
+            Me.Enabled = True   ' Mono refuses to close a disabled form
             Me.Close()
 
         End With
@@ -2364,9 +2365,8 @@ Partial Public Class mFrmSY0761
 
         For Each strBuf As String In System.IO.Directory.GetFiles(strBack_Folder, strFileName & "_*.TXT")
 
-            ' Strips the folder prefix and the extension from the full path that GetFiles returns,
-            ' leaving the yyyyMMddHHmmss stamp.
-            strBackDateTake = Replace(Replace(strBuf, String.Format("{0}\{1}_", strBack_Folder, strFileName), ""), ".TXT", "")
+            ' Strips NAME_ from the file name without its extension, leaving the yyyyMMddHHmmss stamp.
+            strBackDateTake = Replace(Path.GetFileNameWithoutExtension(strBuf), strFileName & "_", "")
 
             intFile_Datatake = CType(strBackDateTake.Substring(0, 8), Integer)
 
