@@ -89,6 +89,26 @@ Friend Module Host
         End Using
     End Function
 
+    ''' <summary>SQL as the database's root (socket authentication), e.g. server-wide settings.</summary>
+    Friend Sub AdminSql(ByVal strSQL As String)
+        Dim sock = Path.Combine(If(Environment.GetEnvironmentVariable("SY0761_DB_DIR"), "/tmp/sy0761-mariadb"), "mysqld.sock")
+        Using p = Process.Start(New ProcessStartInfo("mariadb", $"--socket={sock} -uroot -e ""{strSQL}""") With {.UseShellExecute = False})
+            p.WaitForExit()
+            Assert.Equal(0, p.ExitCode)
+        End Using
+    End Sub
+
+    ''' <summary>Runs SY0761.exe as its own process with the first settings file; returns its exit code.</summary>
+    Friend Function RunProcess(ByVal strArgs As String) As Integer
+        File.WriteAllText(IniFile, mIniFirst)
+        Dim psi As New ProcessStartInfo("mono", "SY0761.exe " & strArgs) With {.UseShellExecute = False, .WorkingDirectory = AppDir}
+        psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        Using p = Process.Start(psi)
+            Assert.True(p.WaitForExit(120000), "the program did not end by itself")
+            Return p.ExitCode
+        End Using
+    End Function
+
     Private ReadOnly Property ConnectionString As String
         Get
             Return Xml.Linq.XDocument.Load(IniFile).Root.Element("Xmlオラクル").Value
@@ -99,8 +119,8 @@ Friend Module Host
     ''' Starts the program as a new process would (fresh module state, the first settings file) and
     ''' returns once the range dialog is shown and its start handlers have run.
     ''' </summary>
-    Friend Sub StartProgram()
-        File.WriteAllText(IniFile, mIniFirst)
+    Friend Sub StartProgram(Optional ByVal blnFirstIni As Boolean = True)
+        If blnFirstIni Then File.WriteAllText(IniFile, mIniFirst)
         mThread = New Thread(Sub()
                                  gobjCommDB = New clsCommDB.mclsCommDB
                                  gobjTenpo = New clsTENPO.mclsTENPO
@@ -152,10 +172,10 @@ Friend Module Host
     End Sub
 
     ''' <summary>The open form of type T once it shows (a modal opened by a key pressed with KeyLater).</summary>
-    Friend Function OpenForm(Of T As Form)() As T
+    Friend Function OpenForm(Of T As Form)(Optional ByVal fits As Func(Of T, Boolean) = Nothing) As T
         Dim frm As T = Nothing
         WaitFor(Function()
-                    frm = Ui(Function() Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible))
+                    frm = Ui(Function() Application.OpenForms.OfType(Of T).ToArray.FirstOrDefault(Function(f) f.Visible AndAlso (fits Is Nothing OrElse fits(f))))
                     Return frm IsNot Nothing
                 End Function)
         Return frm
