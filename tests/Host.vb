@@ -144,6 +144,7 @@ Friend Module Host
                                  mFrmSY0761.Main()
                              End Sub)
         mThread.SetApartmentState(ApartmentState.STA)
+        mThread.IsBackground = True
         mThread.Start()
         WaitFor(Function() gFrmプリント範囲 IsNot Nothing AndAlso gFrmプリント範囲.IsHandleCreated AndAlso Ui(Function() gFrmプリント範囲.txt大分類From.ReadOnly))
         Ui(Function() True)
@@ -168,7 +169,9 @@ Friend Module Host
 
     ''' <summary>Presses key n of the dialog's panel (13..24 are Shift+F1..F12) and waits for its work.</summary>
     Friend Sub Key(ByVal n As Integer)
-        Ui(Sub() gFrmプリント範囲.CntFP.cntFkey_Down_Chk(n))
+        Dim ar = gFrmプリント範囲.BeginInvoke(New MethodInvoker(Sub() gFrmプリント範囲.CntFP.cntFkey_Down_Chk(n)))
+        Assert.True(ar.AsyncWaitHandle.WaitOne(60000), "key " & n & " did not finish")
+        gFrmプリント範囲.EndInvoke(ar)
     End Sub
 
     ''' <summary>The open form of type T once it shows (a modal opened by a key pressed with KeyLater).</summary>
