@@ -23,6 +23,7 @@ Public Class DeliveryTests
              "(1, 20261130, 1, 1, 1, 0, 1, 1, 1, 100), (1, 20261201, 1, 1, 2, 0, 1, 1, 1, 200)")
         Exec("INSERT INTO URMZT (KAISYA, S_DATE, TENPO, REGNO, DENP, GYO, JAN, BUMON, KOSU, URKEI) VALUES " &
              "(1, 20261130, 1, 1, 1, 1, 1234568, 12, 1, 100), (1, 20261201, 1, 1, 2, 1, 1234568, 12, 1, 200)")
+        Dim intLines = LogLines().Length
         Assert.Equal(0, RunProcess("1"))
         Dim first = Lines("KYAKURIF")
         Assert.Equal(2, first.Length)
@@ -36,7 +37,7 @@ Public Class DeliveryTests
             Assert.Equal(File.ReadAllBytes(back), File.ReadAllBytes(Path.Combine(OutDir, strName & ".TXT")))
         Next
         Assert.Equal(first.Concat(first), File.ReadAllLines(Path.Combine(FtpDir, "KYAKURIF.TXT")))
-        Dim log = File.ReadAllText(Directory.GetFiles(Path.Combine(AppDir, "LOG")).Max())
+        Dim log = String.Join(vbLf, LogLines().Skip(intLines))
         Assert.Contains("自動実行モードで起動しました。", log)
         Assert.Contains("顧客買上明細処理成功：2件", log)
         Assert.Contains("商品ﾏｽﾀﾒﾝﾃ処理成功：0件", log)
@@ -46,8 +47,7 @@ Public Class DeliveryTests
     Public Sub Without_the_FTP_peer_the_result_boxes_show_the_failure_the_files_stay_and_the_log_holds_it()
         Host.ResetData()
         Host.StartProgram()
-        Dim log = Directory.GetFiles(Path.Combine(AppDir, "LOG")).Max()
-        Dim intLines = File.ReadAllLines(log).Length
+        Dim intLines = LogLines().Length
         mFtp.Stop()
         Try
             Key(12)
@@ -57,7 +57,7 @@ Public Class DeliveryTests
         Assert.Equal(Enumerable.Repeat("FTP送信失敗", 5), Ui(Function() {gFrmプリント範囲.txt大分類From.Text, gFrmプリント範囲.txt分類From.Text,
             gFrmプリント範囲.txt部門From.Text, gFrmプリント範囲.txt仕入先From.Text, gFrmプリント範囲.txtメーカーFrom.Text}))
         Assert.Equal(5, Directory.GetFiles(OutDir).Length)
-        Assert.Equal(5, File.ReadAllLines(log).Skip(intLines).Count(Function(l) Not l.Contains("処理成功")))
+        Assert.Equal(5, LogLines().Skip(intLines).Count(Function(l) Not l.Contains("処理成功")))
     End Sub
 
     <Fact>

@@ -197,6 +197,12 @@ Friend Module Host
         Loop
     End Sub
 
+    ''' <summary>Today's log lines of the program (none before its first line).</summary>
+    Friend Function LogLines() As String()
+        Dim strLog = Path.Combine(AppDir, "LOG", Format(Now, "yyyyMMdd") & ".LOG")
+        Return If(File.Exists(strLog), File.ReadAllLines(strLog), {})
+    End Function
+
     ''' <summary>The lines of an export file in the output folder.</summary>
     Friend Function Lines(ByVal strName As String) As String()
         Return File.ReadAllLines(Path.Combine(OutDir, strName & ".TXT"))
