@@ -10,6 +10,11 @@ Namespace Frmモニター明細
         Inherits Form
         Private mexFetch As Exception
 
+        ''' <summary>Whether an item is to be fetched.</summary>
+        Public Structure Para取得
+            Public blnGetFlag As Boolean
+        End Structure
+
         Protected MustOverride Sub sub取得()
 
         Private Sub mFrm取得_Load(sender As Object, e As EventArgs) Handles Me.Load
@@ -49,9 +54,6 @@ Namespace Frmモニター明細
             Public blnWhereFlag As Boolean
             Public lngFrom As Long
             Public lngTo As Long
-        End Structure
-        Public Structure Para取得
-            Public blnGetFlag As Boolean
         End Structure
 
         Public gcnnMate As OracleConnection

@@ -11,9 +11,6 @@ Namespace Frm集計明細
             Public lngFrom As Long
             Public lngTo As Long
         End Structure
-        Public Structure Para取得
-            Public blnGetFlag As Boolean
-        End Structure
 
         Public gcnnMate As OracleConnection
         Public gintDataTableNo As Integer
