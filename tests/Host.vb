@@ -73,9 +73,8 @@ Friend Module Host
     End Sub
 
     Friend Function Query(ByVal strSQL As String, ParamArray values() As Object) As DataTable
-        Dim cnn As New System.Data.OracleClient.OracleConnection(ConnectionString)
-        cnn.Open()
-        Using cmd = cnn.CreateCommand()
+        Using cnn As New System.Data.OracleClient.OracleConnection(ConnectionString), cmd = cnn.CreateCommand()
+            cnn.Open()
             cmd.CommandText = strSQL
             For i = 0 To values.Length - 1
                 cmd.Parameters.Add(New MySqlParameter("@p" & i, values(i)))
@@ -84,7 +83,6 @@ Friend Module Host
             Using rdr = cmd.ExecuteReader()
                 dtb.Load(rdr)
             End Using
-            cnn.Close()
             Return dtb
         End Using
     End Function
