@@ -83,6 +83,12 @@ Public Class DialogTests
         Ui(Sub()
                Assert.Equal({"F1" & vbCrLf & "終了", "F3" & vbCrLf & "中止", "F12" & vbCrLf & "実行"},
                             {frm.CntFP.btnF(1).Text, frm.CntFP.btnF(3).Text, frm.CntFP.btnF(12).Text})
+               ' the three keys lie inside the screen, also when its font scales the key panel
+               For Each n In {1, 3, 12}
+                   Dim r = frm.CntFP.btnF(n).Bounds
+                   r.Offset(frm.CntFP.Location)
+                   Assert.True(frm.ClientRectangle.Contains(r), "F" & n & " " & r.ToString & " outside " & frm.ClientRectangle.ToString)
+               Next
                frm.CntFP.cntFkey_Down_Chk(1)
            End Sub)
         WaitFor(Function() Ui(Function() Not Application.OpenForms.OfType(Of FrmSY0761_設定).Any))

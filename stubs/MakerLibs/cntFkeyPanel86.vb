@@ -90,8 +90,9 @@ Namespace cntFkeyPanel86
             cntFkey_Down_Chk(CInt(DirectCast(sender, Button).Tag))
         End Sub
 
-        Protected Overrides Sub OnResize(ByVal e As EventArgs)
-            MyBase.OnResize(e)
+        ' Placed when the control lays itself out, after a form's font scaling has scaled the children too.
+        Protected Overrides Sub OnLayout(ByVal e As LayoutEventArgs)
+            MyBase.OnLayout(e)
             subLayout()
         End Sub
 

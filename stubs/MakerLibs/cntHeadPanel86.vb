@@ -36,8 +36,9 @@ Namespace cntHaedPanel86
             Next
         End Sub
 
-        Protected Overrides Sub OnResize(ByVal e As EventArgs)
-            MyBase.OnResize(e)
+        ' Placed when the control lays itself out, after a form's font scaling has scaled the children too.
+        Protected Overrides Sub OnLayout(ByVal e As LayoutEventArgs)
+            MyBase.OnLayout(e)
             subLayout()
         End Sub
 
