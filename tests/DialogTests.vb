@@ -60,7 +60,7 @@ Public Class DialogTests
                frm.txt担当者.Text = "123"
                frm.btnOK.PerformClick()
            End Sub)
-        Assert.Equal("00123", Ui(Function() gFrmプリント範囲.CntHP.lblHP(8).Text))
+        WaitFor(Function() Ui(Function() gFrmプリント範囲.CntHP.lblHP(8).Text) = "00123")
         Host.EndProgram()
         Assert.Contains("<Xml担当者>00123</Xml担当者>", File.ReadAllText(IniFile))
         Host.StartProgram(False)
