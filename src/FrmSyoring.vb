@@ -33,6 +33,7 @@ Public Class FrmSyoring
     End Sub
 
     Private Sub FrmSyoring_Load(sender As System.Object, e As System.EventArgs) Handles Me.Load
+        Me.DialogResult = Windows.Forms.DialogResult.None
         Me.BeginInvoke(New EventHandler(AddressOf FrmSyoring_Shown), sender, e)
     End Sub
 
@@ -43,6 +44,8 @@ Public Class FrmSyoring
         ' The extraction runs synchronously on the UI thread. This call lets the bar repaint at 10
         ' before the long call blocks the thread.
         Application.DoEvents()
+        ' A cancel during that call has already closed the form with No: nothing is extracted.
+        If Me.DialogResult = Windows.Forms.DialogResult.No Then Exit Sub
 
         ' A value outside 1 to 5 runs nothing and leaves DialogResult unset. Closing a modal form
         ' in that state reports Cancel.

@@ -2299,10 +2299,11 @@ Partial Public Class mFrmSY0761
             ' The FTP APPE command makes the server add to an existing remote file of the same
             ' name instead of replacing it.
             objWebClient.UploadFile(strTargetHost, "APPE", strSourceFile)
-            objWebClient.Dispose()
         Catch ex As Exception
             subFtpUpload = False
             gobjCommDB.psbログ出力(ex.Message)
+        Finally
+            objWebClient.Dispose()
         End Try
 
 
@@ -3033,7 +3034,7 @@ Partial Public Class mFrmSY0761
             ' DATA10 50 and DATA11 30 gives URKEI 920.
             dtRowInsert("URKEI") = CType(dtRow("DATA3"), Decimal) - CType(dtRow("DATA10"), Decimal) - CType(dtRow("DATA11"), Decimal)
             dtRowInsert("DKEI") = 0
-            dtRowInsert("NEBK") = CType(dtRow("DATA4"), Decimal)
+            dtRowInsert("NEBK") = CType(dtRow("DATA10"), Decimal) + CType(dtRow("DATA11"), Decimal)
             dtRowInsert("REPORT") = 0
             dtRowInsert("KIKAKUCD") = 0
             dtRowInsert("POINT1") = 0
