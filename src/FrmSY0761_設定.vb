@@ -22,9 +22,9 @@ Public Class FrmSY0761_設定
 
 #End Region
 
-#Region "FrmSY0761_Shown   初期処理            "
+#Region "FrmSY0761_設定_Shown   初期処理            "
     '***************************************************************************************
-    '*  NAME         :  FrmSY0761_Shown                                                     *
+    '*  NAME         :  FrmSY0761_設定_Shown                                                  *
     '*  Function     :  初期処理                                                            *
     '*  Parameter    :  なし                                                                *
     '*  Returns      :  なし                                                                *
@@ -76,7 +76,7 @@ Public Class FrmSY0761_設定
     End Sub
 #End Region
 
-#Region "FrmSY0761_KeyDown  ファンクションキー押下処理         "
+#Region "FrmSY0761_設定_KeyDown  ファンクションキー押下処理         "
     '***************************************************************************************
     '*  NAME         :  FrmSY0761_設定_KeyDown                                               *
     '*  Function     :  Fｷｰ押下処理                                                         *
