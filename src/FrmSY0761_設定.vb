@@ -13,10 +13,6 @@ Public Class FrmSY0761_設定
 #Region "定数宣言"
     '/// Fｷｰ
     Private Const F終了 As Integer = 1
-    ''' <summary>
-    ''' These numbers are key indices on the function-key panel. They must equal the indices
-    ''' configured in the Shown handler, or the key handler below will not match them.
-    ''' </summary>
     Private Const F中止 As Integer = 3
     Private Const F実行 As Integer = 12
 
@@ -43,18 +39,16 @@ Public Class FrmSY0761_設定
 
         'Fkey表示設定
         CntFP.mcntFPintF_FUNC(0) = True
-        ' Keys 1 and 3 are set with literal indices. These must stay equal to F終了 and F中止, or F1
-        ' and F3 will not reach their cases in the key handler.
-        CntFP.mcntFPintF_FUNC(1) = True
-        CntFP.mcntFPstrL_NAME(1) = "F1"
-        CntFP.mcntFPstrB_NAME(1) = "終了"
-        CntFP.mcntFPcolBColor(1) = Color.LightCoral
-        CntFP.mcntFPcolFColor(1) = Color.Black
-        CntFP.mcntFPintF_FUNC(3) = True
-        CntFP.mcntFPstrL_NAME(3) = "F3"
-        CntFP.mcntFPstrB_NAME(3) = "中止"
-        CntFP.mcntFPcolBColor(3) = Color.LightPink
-        CntFP.mcntFPcolFColor(3) = Color.Red
+        CntFP.mcntFPintF_FUNC(F終了) = True
+        CntFP.mcntFPstrL_NAME(F終了) = "F1"
+        CntFP.mcntFPstrB_NAME(F終了) = "終了"
+        CntFP.mcntFPcolBColor(F終了) = Color.LightCoral
+        CntFP.mcntFPcolFColor(F終了) = Color.Black
+        CntFP.mcntFPintF_FUNC(F中止) = True
+        CntFP.mcntFPstrL_NAME(F中止) = "F3"
+        CntFP.mcntFPstrB_NAME(F中止) = "中止"
+        CntFP.mcntFPcolBColor(F中止) = Color.LightPink
+        CntFP.mcntFPcolFColor(F中止) = Color.Red
         CntFP.mcntFPintF_FUNC(F実行) = True
         CntFP.mcntFPstrL_NAME(F実行) = "F12"
         CntFP.mcntFPstrB_NAME(F実行) = "実行"
@@ -92,7 +86,7 @@ Public Class FrmSY0761_設定
         If e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F12 Then
             ' Keys.F1 is 112, so subtracting 111 gives the key number. For example, F12 (123)
             ' becomes 12.
-            Call CntFP.cntFkey_Down_Chk(CInt(e.KeyCode - 111))
+            Call CntFP.cntFkey_Down_Chk(e.KeyCode - 111)
         End If
 
     End Sub
