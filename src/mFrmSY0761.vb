@@ -426,46 +426,46 @@ Partial Public Class mFrmSY0761
 
                 'F1　項目設定
                 .mcntFPintF_FUNC(0) = True
-                .mcntFPintF_FUNC(1) = True
-                .mcntFPstrL_NAME(1) = "F1"
-                .mcntFPstrB_NAME(1) = "終了"
-                .mcntFPcolBColor(1) = Color.LightCoral
-                .mcntFPcolFColor(1) = Color.Black
+                .mcntFPintF_FUNC(C_F終了) = True
+                .mcntFPstrL_NAME(C_F終了) = "F1"
+                .mcntFPstrB_NAME(C_F終了) = "終了"
+                .mcntFPcolBColor(C_F終了) = Color.LightCoral
+                .mcntFPcolFColor(C_F終了) = Color.Black
 
                 'F3　項目設定
-                .mcntFPintF_FUNC(3) = False
-                .mcntFPstrL_NAME(3) = "F3"
-                .mcntFPstrB_NAME(3) = "中止"
-                .mcntFPcolBColor(3) = Color.LightPink
-                .mcntFPcolFColor(3) = Color.Red
+                .mcntFPintF_FUNC(C_F中止) = False
+                .mcntFPstrL_NAME(C_F中止) = "F3"
+                .mcntFPstrB_NAME(C_F中止) = "中止"
+                .mcntFPcolBColor(C_F中止) = Color.LightPink
+                .mcntFPcolFColor(C_F中止) = Color.Red
 
                 'F5　項目設定
-                .mcntFPintF_FUNC(5) = False
-                .mcntFPstrL_NAME(5) = "F5"
-                .mcntFPstrB_NAME(5) = "表示"
-                .mcntFPcolBColor(5) = gcolB表示
-                .mcntFPcolFColor(5) = gcolF表示
+                .mcntFPintF_FUNC(C_F印刷) = False
+                .mcntFPstrL_NAME(C_F印刷) = "F5"
+                .mcntFPstrB_NAME(C_F印刷) = "表示"
+                .mcntFPcolBColor(C_F印刷) = gcolB表示
+                .mcntFPcolFColor(C_F印刷) = gcolF表示
 
                 'F6　項目設定
-                .mcntFPintF_FUNC(6) = False
-                .mcntFPstrL_NAME(6) = "F6"
-                .mcntFPstrB_NAME(6) = "即印字"
-                .mcntFPcolBColor(6) = gcolB即印字
-                .mcntFPcolFColor(6) = gcolF即印字
+                .mcntFPintF_FUNC(C_F即印刷) = False
+                .mcntFPstrL_NAME(C_F即印刷) = "F6"
+                .mcntFPstrB_NAME(C_F即印刷) = "即印字"
+                .mcntFPcolBColor(C_F即印刷) = gcolB即印字
+                .mcntFPcolFColor(C_F即印刷) = gcolF即印字
 
                 'F7　項目設定
-                .mcntFPintF_FUNC(7) = False
-                .mcntFPstrL_NAME(7) = "F7"
-                .mcntFPstrB_NAME(7) = "ＰＤＦ"
-                .mcntFPcolBColor(7) = gcolBＰＤＦ
-                .mcntFPcolFColor(7) = gcolFＰＤＦ
+                .mcntFPintF_FUNC(C_FＰＤＦ) = False
+                .mcntFPstrL_NAME(C_FＰＤＦ) = "F7"
+                .mcntFPstrB_NAME(C_FＰＤＦ) = "ＰＤＦ"
+                .mcntFPcolBColor(C_FＰＤＦ) = gcolBＰＤＦ
+                .mcntFPcolFColor(C_FＰＤＦ) = gcolFＰＤＦ
 
                 'F8　項目設定
-                .mcntFPintF_FUNC(8) = False
-                .mcntFPstrL_NAME(8) = "F8"
-                .mcntFPstrB_NAME(8) = "ＣＳＶ"
-                .mcntFPcolBColor(8) = gcolBＣＳＶ
-                .mcntFPcolFColor(8) = gcolFＣＳＶ
+                .mcntFPintF_FUNC(C_FＣＳＶ) = False
+                .mcntFPstrL_NAME(C_FＣＳＶ) = "F8"
+                .mcntFPstrB_NAME(C_FＣＳＶ) = "ＣＳＶ"
+                .mcntFPcolBColor(C_FＣＳＶ) = gcolBＣＳＶ
+                .mcntFPcolFColor(C_FＣＳＶ) = gcolFＣＳＶ
 
                 'F9　項目設定
                 .mcntFPintF_FUNC(9) = False
@@ -475,25 +475,25 @@ Partial Public Class mFrmSY0761
                 .mcntFPcolFColor(9) = gcolFＣＳＶ
 
                 'F12　項目設定
-                .mcntFPintF_FUNC(12) = True
-                .mcntFPstrL_NAME(12) = "F12"
-                .mcntFPstrB_NAME(12) = "実行"
-                .mcntFPcolBColor(12) = Color.White
-                .mcntFPcolFColor(12) = Color.Black
+                .mcntFPintF_FUNC(C_F実行) = True
+                .mcntFPstrL_NAME(C_F実行) = "F12"
+                .mcntFPstrB_NAME(C_F実行) = "実行"
+                .mcntFPcolBColor(C_F実行) = Color.White
+                .mcntFPcolFColor(C_F実行) = Color.Black
 
                 'F13　項目設定
-                .mcntFPintF_FUNC(13) = False
-                .mcntFPstrL_NAME(13) = "F1 "
-                .mcntFPstrB_NAME(13) = "担当者"
-                .mcntFPcolBColor(13) = Color.LightGray
-                .mcntFPcolFColor(13) = Color.Black
+                .mcntFPintF_FUNC(C_F担当) = False
+                .mcntFPstrL_NAME(C_F担当) = "F1 "
+                .mcntFPstrB_NAME(C_F担当) = "担当者"
+                .mcntFPcolBColor(C_F担当) = Color.LightGray
+                .mcntFPcolFColor(C_F担当) = Color.Black
 
                 'F17　項目設定
-                .mcntFPintF_FUNC(17) = False
-                .mcntFPstrL_NAME(17) = "F5 "
-                .mcntFPstrB_NAME(17) = "設定"
-                .mcntFPcolBColor(17) = Color.LightGray
-                .mcntFPcolFColor(17) = Color.Black
+                .mcntFPintF_FUNC(C_F設定) = False
+                .mcntFPstrL_NAME(C_F設定) = "F5 "
+                .mcntFPstrB_NAME(C_F設定) = "設定"
+                .mcntFPcolBColor(C_F設定) = Color.LightGray
+                .mcntFPcolFColor(C_F設定) = Color.Black
 
             End With
 
@@ -508,15 +508,15 @@ Partial Public Class mFrmSY0761
             .CntHP.mcntHP_Disp()
 
             ' Only F1, F3, F12, F13 and F17 respond; the F5 to F8 output keys stay off.
-            .Fkey(1) = True
-            .Fkey(3) = True
-            .Fkey(5) = False
-            .Fkey(6) = False	'即印字
-            .Fkey(7) = False
-            .Fkey(8) = False
-            .Fkey(12) = True
-            .Fkey(13) = True
-            .Fkey(17) = True
+            .Fkey(C_F終了) = True
+            .Fkey(C_F中止) = True
+            .Fkey(C_F印刷) = False
+            .Fkey(C_F即印刷) = False	'即印字
+            .Fkey(C_FＰＤＦ) = False
+            .Fkey(C_FＣＳＶ) = False
+            .Fkey(C_F実行) = True
+            .Fkey(C_F担当) = True
+            .Fkey(C_F設定) = True
             .subFkey_Function()
 
 
@@ -3779,12 +3779,12 @@ Partial Public Class mFrmSY0761
 
 
             Select Case e
-                Case 3
+                Case C_F中止
                     With gFrmプリント範囲
                     End With
 
 
-                Case 17
+                Case C_F設定
 
                     objSy_Home_Set = New FrmSY0761_設定
                     objSy_Home_Set.ShowDialog()
@@ -3792,17 +3792,17 @@ Partial Public Class mFrmSY0761
                     .CntFP.cntsubFP_Disp(1)
 
 
-                Case 1
+                Case C_F終了
                     glngIni担当者 = .glngIni担当者
                     .Close()
                     Me.Close()
 
-                Case 5
-                Case 6
-                Case 7
-                Case 8
+                Case C_F印刷
+                Case C_F即印刷
+                Case C_FＰＤＦ
+                Case C_FＣＳＶ
 
-                Case 12
+                Case C_F実行
                     If fnc実行条件チェック() Then
                         Call fnc処理実行()
                     End If
