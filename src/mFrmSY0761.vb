@@ -526,17 +526,17 @@ Partial Public Class mFrmSY0761
             ' across month and year ends. A manual run defaults to the start date itself.
             If gblnAutoRun = True Then
                 dtFrom = Date.Parse(Format(gintSTART_Date, "0000-00-00"))
-                .gudt項目Data(3).mlngInitFrom = Format(dtFrom.AddDays(-1), "yyyyMMdd")
-                .gudt項目Data(3).mlngInitTo = Format(dtFrom.AddDays(-1), "yyyyMMdd")
+                .gudt項目Data(C_日付).mlngInitFrom = Format(dtFrom.AddDays(-1), "yyyyMMdd")
+                .gudt項目Data(C_日付).mlngInitTo = Format(dtFrom.AddDays(-1), "yyyyMMdd")
             Else
-                .gudt項目Data(3).mlngInitFrom = gintSTART_Date
-                .gudt項目Data(3).mlngInitTo = gintSTART_Date
+                .gudt項目Data(C_日付).mlngInitFrom = gintSTART_Date
+                .gudt項目Data(C_日付).mlngInitTo = gintSTART_Date
             End If
-            .gudtチェックボックス項目Data(1).mblnchkNm1_Chk = True
-            .gudtチェックボックス項目Data(1).mblnchkNm2_Chk = True
-            .gudtチェックボックス項目Data(1).mblnchkNm3_Chk = True
-            .gudtチェックボックス項目Data(1).mblnchkNm4_Chk = True
-            .gudtチェックボックス項目Data(1).mblnchkNm5_Chk = True
+            .gudtチェックボックス項目Data(C_チェック1).mblnchkNm1_Chk = True
+            .gudtチェックボックス項目Data(C_チェック1).mblnchkNm2_Chk = True
+            .gudtチェックボックス項目Data(C_チェック1).mblnchkNm3_Chk = True
+            .gudtチェックボックス項目Data(C_チェック1).mblnchkNm4_Chk = True
+            .gudtチェックボックス項目Data(C_チェック1).mblnchkNm5_Chk = True
 
             .gblnSNAME_Home_get = True
 
@@ -1368,8 +1368,8 @@ Partial Public Class mFrmSY0761
 
     End Sub
     ''' <summary>
-    ''' The call order fixes each item's slot in gudt項目Data: 1 is the store, 3 the processing date,
-    ''' 4 to 8 the five exports, and 16 the part number. Other code addresses these slots by number.
+    ''' Each item goes into the slot of gudt項目Data named by its constant: C_店舗 the store, C_日付
+    ''' the processing date, C_大分 to C_メーカー the five exports, C_品番 the part number; 0 the title.
     ''' </summary>
     Private Sub subXml_to_項目Data()
 
@@ -1380,102 +1380,102 @@ Partial Public Class mFrmSY0761
         Call sub各項目定義変換処理(arData, 0)
 
         arData = Split(mXml画面定義.Xml店舗, ",")
-        Call sub各項目定義変換処理(arData, 1)
+        Call sub各項目定義変換処理(arData, C_店舗)
 
         arData = Split(mXml画面定義.Xml年月, ",")
-        Call sub各項目定義変換処理(arData, 2)
+        Call sub各項目定義変換処理(arData, C_年月)
 
         arData = Split(mXml画面定義.Xml日付, ",")
-        Call sub各項目定義変換処理(arData, 3)
+        Call sub各項目定義変換処理(arData, C_日付)
 
         arData = Split(mXml画面定義.Xml大分類, ",")
-        Call sub各項目定義変換処理(arData, 4)
+        Call sub各項目定義変換処理(arData, C_大分)
 
         arData = Split(mXml画面定義.Xml分類, ",")
-        Call sub各項目定義変換処理(arData, 5)
+        Call sub各項目定義変換処理(arData, C_分類)
 
         arData = Split(mXml画面定義.Xml部門, ",")
-        Call sub各項目定義変換処理(arData, 6)
+        Call sub各項目定義変換処理(arData, C_部門)
 
         arData = Split(mXml画面定義.Xml仕入先, ",")
-        Call sub各項目定義変換処理(arData, 7)
+        Call sub各項目定義変換処理(arData, C_仕入先)
 
         arData = Split(mXml画面定義.Xmlメーカー, ",")
-        Call sub各項目定義変換処理(arData, 8)
+        Call sub各項目定義変換処理(arData, C_メーカー)
 
         arData = Split(mXml画面定義.Xml商品, ",")
-        Call sub各項目定義変換処理(arData, 9)
+        Call sub各項目定義変換処理(arData, C_商品)
 
         arData = Split(mXml画面定義.Xml得意先, ",")
-        Call sub各項目定義変換処理(arData, 10)
+        Call sub各項目定義変換処理(arData, C_得意先)
 
         arData = Split(mXml画面定義.Xml担当者, ",")
-        Call sub各項目定義変換処理(arData, 11)
+        Call sub各項目定義変換処理(arData, C_担当者)
 
         arData = Split(mXml画面定義.Xmlクラス, ",")
-        Call sub各項目定義変換処理(arData, 12)
+        Call sub各項目定義変換処理(arData, C_クラス)
 
         arData = Split(mXml画面定義.Xml委託, ",")
-        Call sub各項目定義変換処理(arData, 13)
+        Call sub各項目定義変換処理(arData, C_委託)
 
         arData = Split(mXml画面定義.Xmlレポート, ",")
-        Call sub各項目定義変換処理(arData, 14)
+        Call sub各項目定義変換処理(arData, C_レポート)
 
         arData = Split(mXml画面定義.Xmlレジ, ",")
-        Call sub各項目定義変換処理(arData, 15)
+        Call sub各項目定義変換処理(arData, C_レジ)
 
 
         arData = Split(mXml画面定義.Xml品番, ",")
-        Call sub各項目定義変換処理(arData, 16)
+        Call sub各項目定義変換処理(arData, C_品番)
 
         arData = Split(mXml画面定義.Xmlカラー, ",")
-        Call sub各項目定義変換処理(arData, 17)
+        Call sub各項目定義変換処理(arData, C_カラー)
 
         arData = Split(mXml画面定義.Xmlサイズ, ",")
-        Call sub各項目定義変換処理(arData, 18)
+        Call sub各項目定義変換処理(arData, C_サイズ)
 
         arData = Split(mXml画面定義.Xml季節, ",")
-        Call sub各項目定義変換処理(arData, 19)
+        Call sub各項目定義変換処理(arData, C_季節)
 
         arData = Split(mXml画面定義.Xml年月日, ",")
-        Call sub各項目定義変換処理(arData, 20)
+        Call sub各項目定義変換処理(arData, C_年月日)
 
         arData = Split(mXml画面定義.Xml年月日２, ",")
-        Call sub各項目定義変換処理(arData, 21)
+        Call sub各項目定義変換処理(arData, C_年月日２)
 
         arData = Split(mXml画面定義.Xml年月日３, ",")
-        Call sub各項目定義変換処理(arData, 22)
+        Call sub各項目定義変換処理(arData, C_年月日３)
 
         arData = Split(mXml画面定義.Xml年月日４, ",")
-        Call sub各項目定義変換処理(arData, 23)
+        Call sub各項目定義変換処理(arData, C_年月日４)
 
         arData = Split(mXml画面定義.Xmlチェック1, ",")
-        Call subチェックボックス定義変換処理(arData, 1)
+        Call subチェックボックス定義変換処理(arData, C_チェック1)
 
         arData = Split(mXml画面定義.Xmlチェック2, ",")
-        Call subチェックボックス定義変換処理(arData, 2)
+        Call subチェックボックス定義変換処理(arData, C_チェック2)
 
         arData = Split(mXml画面定義.Xmlラジオ1, ",")
-        Call subラジオボックス定義変換処理(arData, 1)
+        Call subラジオボックス定義変換処理(arData, C_ラジオ1)
 
         arData = Split(mXml画面定義.Xmlラジオ2, ",")
-        Call subラジオボックス定義変換処理(arData, 2)
+        Call subラジオボックス定義変換処理(arData, C_ラジオ2)
 
         arData = Split(mXml画面定義.Xmlラジオ3, ",")
-        Call subラジオボックス定義変換処理(arData, 3)
+        Call subラジオボックス定義変換処理(arData, C_ラジオ3)
 
 
         arData = Split(mXml画面定義.Xml帳票ヘッダーA, ",")
-        Call sub帳票ヘッダー項目定義変換処理(arData, 1)
+        Call sub帳票ヘッダー項目定義変換処理(arData, C_ヘッダー1)
 
         arData = Split(mXml画面定義.Xml帳票ヘッダーB, ",")
-        Call sub帳票ヘッダー項目定義変換処理(arData, 2)
+        Call sub帳票ヘッダー項目定義変換処理(arData, C_ヘッダー2)
 
         arData = Split(mXml画面定義.Xml帳票ヘッダーC, ",")
-        Call sub帳票ヘッダー項目定義変換処理(arData, 3)
+        Call sub帳票ヘッダー項目定義変換処理(arData, C_ヘッダー3)
 
         arData = Split(mXml画面定義.Xml帳票ヘッダーD, ",")
-        Call sub帳票ヘッダー項目定義変換処理(arData, 4)
+        Call sub帳票ヘッダー項目定義変換処理(arData, C_ヘッダー4)
 
         gstrPrinterNm = mXml画面定義.Xmlプリンター
 
@@ -1594,7 +1594,7 @@ Partial Public Class mFrmSY0761
 
     End Sub
     ''' <summary>
-    ''' Fields 13 and 14 are the initial From and To values. Only slot 16 keeps them as text,
+    ''' Fields 13 and 14 are the initial From and To values. Only slot C_品番 keeps them as text,
     ''' because its defaults are not numbers; every other slot must convert to Long.
     ''' </summary>
     Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
@@ -1618,7 +1618,7 @@ Partial Public Class mFrmSY0761
         Else
             gudt項目Data(i).mintToTxtFlag = 0
         End If
-        If i = 16 Then
+        If i = C_品番 Then
             gudt項目Data(i).mstrInitFrom = strData(13)
             gudt項目Data(i).mstrInitTo = strData(14).Trim
         Else
@@ -1919,7 +1919,7 @@ Partial Public Class mFrmSY0761
 
         With gFrmプリント範囲
             If gintIni処理店舗 = 99999 Then
-                If .gudt項目Data(1).mintFlag = 1 Then
+                If .gudt項目Data(C_店舗).mintFlag = 1 Then
                     .txt店舗From.Focus()
                 Else
                     .txt年月日From.Focus()
@@ -2957,7 +2957,7 @@ Partial Public Class mFrmSY0761
 
             Call .subPara_new()
 
-            .gintBaraType = 0
+            .gintBaraType = C_基本
             .gintTABLE = 34  'URTDT 実績日別売上        
 
             .gblnGeT明細 = False
@@ -3066,7 +3066,7 @@ Partial Public Class mFrmSY0761
 
             Call .subPara_new()
 
-            .gintBaraType = 0
+            .gintBaraType = C_基本
             .gintTABLE = 34  'URUDT                        
 
             .gblnGeT明細 = True
@@ -3239,7 +3239,7 @@ Partial Public Class mFrmSY0761
 
             Call .subPara_new()
 
-            .gintBaraType = 0
+            .gintBaraType = C_基本
             .gintTABLE = 34  'URTDT 実績日別売上        
 
             .gblnGeT明細 = True
@@ -3388,7 +3388,7 @@ Partial Public Class mFrmSY0761
             Call .subPara_new()
 
             .gintDataTableNo = 1
-            .gintBaraType = 1
+            .gintBaraType = C_バラ
             .gblnFrmDisp = True
             .gintTanaDate = 0
 
@@ -3421,7 +3421,7 @@ Partial Public Class mFrmSY0761
             Call .subPara_new()
 
             .gintDataTableNo = 1
-            .gintBaraType = 1
+            .gintBaraType = C_バラ
             .gblnFrmDisp = True
             .gintTanaDate = 0
 
@@ -3455,7 +3455,7 @@ Partial Public Class mFrmSY0761
             Call .subPara_new()
 
             .gintDataTableNo = 1
-            .gintBaraType = 1
+            .gintBaraType = C_バラ
             .gblnFrmDisp = True
             .gintTanaDate = 0
 
@@ -3549,7 +3549,7 @@ Partial Public Class mFrmSY0761
 
             Call .subPara_new()
 
-            .gintBaraType = 0
+            .gintBaraType = C_基本
             .gintTABLE = 34
             .gblnGeT明細 = True
             .gblnGet合計 = False
@@ -3853,7 +3853,7 @@ Partial Public Class mFrmSY0761
         With gFrmモニター明細
 
             '店舗 処理店舗が99999以外の時は画面から
-            If gudt項目Data(1).mintFlag <> 0 Then
+            If gudt項目Data(C_店舗).mintFlag <> 0 Then
                 If gintIni処理店舗 = 99999 Then
                     If CType(gFrmプリント範囲.txt店舗From.Text, Long) = 0 And CType(gFrmプリント範囲.txt店舗To.Text, Long) >= 99999 Then
                         .gPara基本(3).blnWhereFlag = False
@@ -3874,16 +3874,16 @@ Partial Public Class mFrmSY0761
             Dim lngDate As Long
 
             lngDate = Replace(gFrmプリント範囲.txt日付From.Text, "/", "")
-            If gudt項目Data(3).mintToTxtFlag = 1 Then
+            If gudt項目Data(C_日付).mintToTxtFlag = 1 Then
                 lngDateTo = Replace(gFrmプリント範囲.txt日付To.Text, "/", "")
             End If
 
-            If gudt項目Data(3).mintFlag = 1 Then
+            If gudt項目Data(C_日付).mintFlag = 1 Then
                 If lngDate = 0 And lngDateTo >= 99999999 Then
                 Else
 
                     .gPara基本(1).blnWhereFlag = True
-                    If gudt項目Data(3).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_日付).mintToTxtFlag = 1 Then
                         .gPara基本(1).lngFrom = lngDate
                         .gPara基本(1).lngTo = lngDateTo
                     Else
@@ -3904,7 +3904,7 @@ Partial Public Class mFrmSY0761
         With gFrm集計明細
 
             '店舗 処理店舗が99999以外の時は画面から
-            If gudt項目Data(1).mintFlag <> 0 Then
+            If gudt項目Data(C_店舗).mintFlag <> 0 Then
                 If gintIni処理店舗 = 99999 Then
                     If CType(gFrmプリント範囲.txt店舗From.Text, Long) = 0 And CType(gFrmプリント範囲.txt店舗To.Text, Long) >= 99999 Then
                         .gPara基本(3).blnWhereFlag = False
@@ -3925,16 +3925,16 @@ Partial Public Class mFrmSY0761
             Dim lngDate As Long
 
             lngDate = Replace(gFrmプリント範囲.txt日付From.Text, "/", "")
-            If gudt項目Data(3).mintToTxtFlag = 1 Then
+            If gudt項目Data(C_日付).mintToTxtFlag = 1 Then
                 lngDateTo = Replace(gFrmプリント範囲.txt日付To.Text, "/", "")
             End If
 
-            If gudt項目Data(3).mintFlag = 1 Then
+            If gudt項目Data(C_日付).mintFlag = 1 Then
                 If lngDate = 0 And lngDateTo >= 99999999 Then
                 Else
 
                     .gPara基本(1).blnWhereFlag = True
-                    If gudt項目Data(3).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_日付).mintToTxtFlag = 1 Then
                         .gPara基本(1).lngFrom = lngDate
                         .gPara基本(1).lngTo = lngDateTo
                     Else
