@@ -2149,9 +2149,9 @@ Partial Public Class mFrmSY0761
             If mblnGoKyakurif Then
 
                 '****************　顧客買上明細　****************************
-                SubBackUp("KYAKURIF")
+                SubBackUp(C_strFile_Name_Kyakurif)
 
-                gFrmSyoring.mintSyoriKbn = 1
+                gFrmSyoring.mintSyoriKbn = C_INT_KYAKURIF
                 ' A Yes result from gFrmSyoring counts as a successful build. Any other result is
                 ' logged as a failure and shown as NG.
                 If gFrmSyoring.ShowDialog() = Windows.Forms.DialogResult.Yes Then
@@ -2159,110 +2159,110 @@ Partial Public Class mFrmSY0761
                     .CntFP.cntsubFP_Disp(6)
                     .CntFP.Refresh()
 
-                    gobjCommDB.psbログ出力(String.Format("{0}処理成功：{1}件", "顧客買上明細", mintCntKyakurif))
+                    gobjCommDB.psbログ出力(String.Format("{0}処理成功：{1}件", C_STR_KYAKURIF, mintCntKyakurif))
                     ' The result box shows the row count on success, "NG" when the build failed,
                     ' or "FTP送信失敗" when the file was built but the upload failed.
                     .txt大分類From.Text = mintCntKyakurif
-                    If Not subFtpUpload("KYAKURIF") Then
+                    If Not subFtpUpload(C_strFile_Name_Kyakurif) Then
                         .txt大分類From.Text = "FTP送信失敗"
                     End If
                 Else
-                    gobjCommDB.psbログ出力(String.Format("{0}処理失敗", "顧客買上明細"))
+                    gobjCommDB.psbログ出力(String.Format("{0}処理失敗", C_STR_KYAKURIF))
                     .txt大分類From.Text = "NG"
 
                 End If
                 ' Pruning runs even after a failure. It only removes backups older than the
                 ' retention period.
-                Call SubOK_File_Delete("KYAKURIF")
+                Call SubOK_File_Delete(C_strFile_Name_Kyakurif)
             End If
 
             If mblnGoBunurif Then
                 '***************　分類売上日別　*****************************
-                SubBackUp("BUNURIF")
+                SubBackUp(C_strFile_Name_Bunurif)
 
-                gFrmSyoring.mintSyoriKbn = 2
+                gFrmSyoring.mintSyoriKbn = C_INT_BUNURIF
                 If gFrmSyoring.ShowDialog() = Windows.Forms.DialogResult.Yes Then
                     .CntFP.mcntFPintPbar(1) = 3
                     .CntFP.cntsubFP_Disp(6)
                     .CntFP.Refresh()
 
-                    gobjCommDB.psbログ出力(String.Format("{0}処理成功：{1}件", "分類売上日別", mintCntBunurif))
+                    gobjCommDB.psbログ出力(String.Format("{0}処理成功：{1}件", C_STR_BUNURIF, mintCntBunurif))
                     .txt分類From.Text = mintCntBunurif
-                    If Not subFtpUpload("BUNURIF") Then
+                    If Not subFtpUpload(C_strFile_Name_Bunurif) Then
                         .txt分類From.Text = "FTP送信失敗"
                     End If
                 Else
-                    gobjCommDB.psbログ出力(String.Format("{0}処理失敗", "分類売上日別"))
+                    gobjCommDB.psbログ出力(String.Format("{0}処理失敗", C_STR_BUNURIF))
                     .txt分類From.Text = "NG"
                 End If
-                Call SubOK_File_Delete("BUNURIF")
+                Call SubOK_File_Delete(C_strFile_Name_Bunurif)
             End If
 
             If mblnGoTanurif Then
                 '****************　単品売上日別　****************************
-                SubBackUp("TANURIF")
+                SubBackUp(C_strFile_Name_Tanurif)
 
-                gFrmSyoring.mintSyoriKbn = 3
+                gFrmSyoring.mintSyoriKbn = C_INT_TANURIF
                 If gFrmSyoring.ShowDialog() = Windows.Forms.DialogResult.Yes Then
                     .CntFP.mcntFPintPbar(1) = 4
                     .CntFP.cntsubFP_Disp(6)
                     .CntFP.Refresh()
 
-                    gobjCommDB.psbログ出力(String.Format("{0}処理成功：{1}件", "単品売上日別", mintCntTanurif))
+                    gobjCommDB.psbログ出力(String.Format("{0}処理成功：{1}件", C_STR_TANURIF, mintCntTanurif))
                     .txt部門From.Text = mintCntTanurif
-                    If Not subFtpUpload("TANURIF") Then
+                    If Not subFtpUpload(C_strFile_Name_Tanurif) Then
                         .txt部門From.Text = "FTP送信失敗"
                     End If
                 Else
-                    gobjCommDB.psbログ出力(String.Format("{0}処理失敗", "単品売上日別"))
+                    gobjCommDB.psbログ出力(String.Format("{0}処理失敗", C_STR_TANURIF))
                     .txt部門From.Text = "NG"
                 End If
-                Call SubOK_File_Delete("TANURIF")
+                Call SubOK_File_Delete(C_strFile_Name_Tanurif)
             End If
 
             If mblnGoKokyakuf Then
                 '*****************　顧客ファイル　*****************************
-                SubBackUp("KOKYAKUF")
+                SubBackUp(C_strFile_Name_Kokyakuf)
 
-                gFrmSyoring.mintSyoriKbn = 4
+                gFrmSyoring.mintSyoriKbn = C_INT_KOKYAKUF
                 If gFrmSyoring.ShowDialog() = Windows.Forms.DialogResult.Yes Then
                     .CntFP.mcntFPintPbar(1) = 5
                     .CntFP.cntsubFP_Disp(6)
                     .CntFP.Refresh()
 
-                    gobjCommDB.psbログ出力(String.Format("{0}処理成功：{1}件", "顧客ﾏｽﾀﾒﾝﾃ", mintCntKokyakuf))
+                    gobjCommDB.psbログ出力(String.Format("{0}処理成功：{1}件", C_STR_KOKYAKUF, mintCntKokyakuf))
                     .txt仕入先From.Text = mintCntKokyakuf
-                    If Not subFtpUpload("KOKYAKUF") Then
+                    If Not subFtpUpload(C_strFile_Name_Kokyakuf) Then
                         .txt仕入先From.Text = "FTP送信失敗"
                     End If
                 Else
-                    gobjCommDB.psbログ出力(String.Format("{0}処理失敗", "顧客ﾏｽﾀﾒﾝﾃ"))
+                    gobjCommDB.psbログ出力(String.Format("{0}処理失敗", C_STR_KOKYAKUF))
                     .txt仕入先From.Text = "NG"
 
                 End If
-                Call SubOK_File_Delete("KOKYAKUF")
+                Call SubOK_File_Delete(C_strFile_Name_Kokyakuf)
             End If
 
             If mblnGoShohinf Then
                 '****************　商品ファイル　****************************
-                SubBackUp("SHOHINF")
+                SubBackUp(C_strFile_Name_Shohinf)
 
-                gFrmSyoring.mintSyoriKbn = 5
+                gFrmSyoring.mintSyoriKbn = C_INT_SHOHINF
                 If gFrmSyoring.ShowDialog() = Windows.Forms.DialogResult.Yes Then
                     .CntFP.mcntFPintPbar(1) = 6
                     .CntFP.cntsubFP_Disp(6)
                     .CntFP.Refresh()
 
-                    gobjCommDB.psbログ出力(String.Format("{0}処理成功：{1}件", "商品ﾏｽﾀﾒﾝﾃ", mintCntShohinf))
+                    gobjCommDB.psbログ出力(String.Format("{0}処理成功：{1}件", C_STR_SHOHINF, mintCntShohinf))
                     .txtメーカーFrom.Text = mintCntShohinf
-                    If Not subFtpUpload("SHOHINF") Then
+                    If Not subFtpUpload(C_strFile_Name_Shohinf) Then
                         .txtメーカーFrom.Text = "FTP送信失敗"
                     End If
                 Else
-                    gobjCommDB.psbログ出力(String.Format("{0}処理失敗", "商品ﾏｽﾀﾒﾝﾃ"))
+                    gobjCommDB.psbログ出力(String.Format("{0}処理失敗", C_STR_SHOHINF))
                     .txtメーカーFrom.Text = "NG"
                 End If
-                Call SubOK_File_Delete("SHOHINF")
+                Call SubOK_File_Delete(C_strFile_Name_Shohinf)
             End If
 
             '下部メッセージ,ステータスパネルクリア
@@ -2399,7 +2399,7 @@ Partial Public Class mFrmSY0761
                 '***************
                 '***************　ファイル書き込み
                 '***************
-                fncKyakurif = fncOutputCSV("KYAKURIF", gdtbKyakurif, mintCntKyakurif)
+                fncKyakurif = fncOutputCSV(C_strFile_Name_Kyakurif, gdtbKyakurif, mintCntKyakurif)
             Else
                 fncKyakurif = False
             End If
@@ -2429,7 +2429,7 @@ Partial Public Class mFrmSY0761
                 '***************
                 '***************　ファイル書き込み
                 '***************
-                fncBunurif = fncOutputCSV("BUNURIF", gdtbBunurif, mintCntBunurif)
+                fncBunurif = fncOutputCSV(C_strFile_Name_Bunurif, gdtbBunurif, mintCntBunurif)
             Else
                 fncBunurif = False
             End If
@@ -2458,7 +2458,7 @@ Partial Public Class mFrmSY0761
                 '***************
                 '***************　ファイル書き込み
                 '***************
-                fncTanurif = fncOutputCSV("TANURIF", gdtbTanurif, mintCntTanurif)
+                fncTanurif = fncOutputCSV(C_strFile_Name_Tanurif, gdtbTanurif, mintCntTanurif)
             Else
                 fncTanurif = False
             End If
@@ -2491,7 +2491,7 @@ Partial Public Class mFrmSY0761
                 '***************
                 '***************　ファイル書き込み
                 '***************
-                fncKokyakuf = fncOutputCSV("KOKYAKUF", gobjKyaku.mDBTable, mintCntKokyakuf)
+                fncKokyakuf = fncOutputCSV(C_strFile_Name_Kokyakuf, gobjKyaku.mDBTable, mintCntKokyakuf)
             Else
                 fncKokyakuf = False
             End If
@@ -2520,7 +2520,7 @@ Partial Public Class mFrmSY0761
                 '***************
                 '***************　ファイル書き込み
                 '***************
-                fncSyohinf = fncOutputCSV("SHOHINF", gobjSyohn.mDBTable, mintCntShohinf)
+                fncSyohinf = fncOutputCSV(C_strFile_Name_Shohinf, gobjSyohn.mDBTable, mintCntShohinf)
             Else
                 fncSyohinf = False
             End If
@@ -2585,7 +2585,7 @@ Partial Public Class mFrmSY0761
                         ' only zero-padded. The same rule is repeated for JAN and SHOHINCD of
                         ' TANURIF and for CD and PLU of SHOHINF, and the three branches have to
                         ' stay identical.
-                        If strFileName = "KYAKURIF" AndAlso DBTable.Columns(iy).ColumnName = "JAN" Then
+                        If strFileName = C_strFile_Name_Kyakurif AndAlso DBTable.Columns(iy).ColumnName = "JAN" Then
                             ' The value is assigned to a Long, so the column must not hold DBNull.
                             ' SHOHINF relies on NVL in makeSqlForShohinf for this.
                             lngWork = DBTable.Rows(ix).Item(iy)
@@ -2596,7 +2596,7 @@ Partial Public Class mFrmSY0761
                             Else
                                 stbWork = stbWork & "," & Format(lngWork, "0000000000000")
                             End If
-                        ElseIf strFileName = "TANURIF" AndAlso (DBTable.Columns(iy).ColumnName = "JAN" Or DBTable.Columns(iy).ColumnName = "SHOHINCD") Then
+                        ElseIf strFileName = C_strFile_Name_Tanurif AndAlso (DBTable.Columns(iy).ColumnName = "JAN" Or DBTable.Columns(iy).ColumnName = "SHOHINCD") Then
                             lngWork = DBTable.Rows(ix).Item(iy)
                             If lngWork = 0 Then
                                 stbWork = stbWork & "," & lngWork
@@ -2605,7 +2605,7 @@ Partial Public Class mFrmSY0761
                             Else
                                 stbWork = stbWork & "," & Format(lngWork, "0000000000000")
                             End If
-                        ElseIf strFileName = "SHOHINF" AndAlso (DBTable.Columns(iy).ColumnName = "CD" Or DBTable.Columns(iy).ColumnName = "PLU") Then
+                        ElseIf strFileName = C_strFile_Name_Shohinf AndAlso (DBTable.Columns(iy).ColumnName = "CD" Or DBTable.Columns(iy).ColumnName = "PLU") Then
                             lngWork = DBTable.Rows(ix).Item(iy)
                             If lngWork = 0 Then
                                 stbWork = stbWork & "," & lngWork
