@@ -586,10 +586,7 @@ Partial Public Class mFrmSY0761
                 objFileStream.Close()
                 subXml_to_項目Data()
             Catch ex As System.Exception
-                Dim clsComM As clsCommDB.mclsCommDB
-
-                clsComM = gobjCommDB
-                With clsComM
+                With gobjCommDB
                     If .FncGET_MSG(90, 90) = True Then
                         MsgBox(.mstrMsg_1)
                     End If
@@ -1487,11 +1484,7 @@ Partial Public Class mFrmSY0761
     ''' The flags go through CType to Boolean on the text, so "1" is True and "0" is False. The X
     ''' and Y values must be integers.
     ''' </summary>
-    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim i As Integer
-
-        i = intI
-
+    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal i As Integer)
         gudtチェックボックス項目Data(i).mintFlag = CType(strData(1), Integer)
         gudtチェックボックス項目Data(i).mstrGbxNm = strData(2)
         gudtチェックボックス項目Data(i).mintLocationX = CType(strData(3), Integer)
@@ -1540,11 +1533,7 @@ Partial Public Class mFrmSY0761
         gudtチェックボックス項目Data(i).mstrchkNm8 = strData(38).Trim
 
     End Sub
-    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim i As Integer
-
-        i = intI
-
+    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal i As Integer)
         gudtラジオボックス項目Data(i).mintFlag = CType(strData(1), Integer)
         gudtラジオボックス項目Data(i).mstrGbxNm = strData(2)
         gudtラジオボックス項目Data(i).mintLocationX = CType(strData(3), Integer)
@@ -1597,10 +1586,7 @@ Partial Public Class mFrmSY0761
     ''' Fields 13 and 14 are the initial From and To values. Only slot C_品番 keeps them as text,
     ''' because its defaults are not numbers; every other slot must convert to Long.
     ''' </summary>
-    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim i As Integer
-
-        i = intI
+    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal i As Integer)
         gudt項目Data(i).mstrName = strData(1)
         gudt項目Data(i).mintFlag = CType(strData(2), Integer)
         gudt項目Data(i).mintKey = CType(strData(3), Integer)
@@ -1661,11 +1647,7 @@ Partial Public Class mFrmSY0761
     ''' Only fields 0 to 30 are read. A longer header string, such as Xml帳票ヘッダーB, has its extra
     ''' names ignored.
     ''' </summary>
-    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim i As Integer
-
-        i = intI
-
+    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal i As Integer)
         gudt帳票ヘッダー項目Data(i).mstrHeaderNm0 = strData(0).Trim
         gudt帳票ヘッダー項目Data(i).mstrHeaderNm1 = strData(1)
         gudt帳票ヘッダー項目Data(i).mstrHeaderNm2 = strData(2)
@@ -2318,8 +2300,6 @@ Partial Public Class mFrmSY0761
     Private Sub SubBackUp(strFileName As String)
         Dim strBack_FileName, strSource_FileName As String
 
-        Dim strWork_FileName As String = gstrOutput_Folder & "\WORK.TXT"
-
         strSource_FileName = gstrOutput_Folder & String.Format("\{0}.TXT", strFileName)
         strBack_FileName = gstrBack_Folder & String.Format("\{0}_{1:yyyyMMddHHmmss}.TXT", strFileName, Now)
         Try
@@ -2537,12 +2517,11 @@ Partial Public Class mFrmSY0761
     ''' Writes every row of DBTable as one comma-separated line, ending in CrLf, in the system ANSI
     ''' encoding. Columns are written in DataTable order and fields are not quoted. Output goes to
     ''' WORK.TXT first and is renamed to NAME.TXT only after the loop ends, so an exception part-way
-    ''' through leaves no partial NAME.TXT. Here strOutput_FileName is the temporary file and
-    ''' strWork_FileName is the final one. intCnt is added to and never reset here; the caller
+    ''' through leaves no partial NAME.TXT. intCnt is added to and never reset here; the caller
     ''' resets it.
     ''' </summary>
     Private Function fncOutputCSV(strFileName As String, ByVal DBTable As DataTable, ByRef intCnt As Integer) As Boolean
-        Dim stbWork As String
+        Dim strLine As String
         Dim strOutput_FileName, strWork_FileName As String
         Dim intDBX, intDBY As Integer
         Dim ix, iy As Integer
@@ -2551,32 +2530,32 @@ Partial Public Class mFrmSY0761
 
         fncOutputCSV = True
 
-        strOutput_FileName = gstrOutput_Folder & "\WORK.TXT"
+        strWork_FileName = gstrOutput_Folder & "\WORK.TXT"
 
-        strWork_FileName = gstrOutput_Folder & String.Format("\{0}.TXT", strFileName)
+        strOutput_FileName = gstrOutput_Folder & String.Format("\{0}.TXT", strFileName)
 
         Try
             ' The file is opened in Append mode, so a WORK.TXT left by an aborted run must be
             ' removed first. Otherwise its lines would be carried into this export.
-            File.Delete(strOutput_FileName)
+            File.Delete(strWork_FileName)
 
             gFrmSyoring.pbrsyori.Value = 60
             Application.DoEvents()
 
             ' FileShare.None keeps WORK.TXT locked while it is written. AutoFlush sends each line
             ' to the file as soon as it is written.
-            Using stw As New StreamWriter(File.Open(strOutput_FileName, System.IO.FileMode.Append, FileAccess.Write, FileShare.None), System.Text.Encoding.Default)
+            Using stw As New StreamWriter(File.Open(strWork_FileName, System.IO.FileMode.Append, FileAccess.Write, FileShare.None), System.Text.Encoding.Default)
                 stw.AutoFlush = True
                 intDBY = DBTable.Rows.Count - 1
                 intDBX = DBTable.Columns.Count - 1
 
                 For ix = 0 To intDBY
                     'ワークセットクリア
-                    stbWork = ""
+                    strLine = ""
                     ' Column 0 is written as is, and the inner loop starts at 1, so the code
                     ' conversion below never applies to the first column. For every export this
                     ' column is a date.
-                    stbWork = stbWork & DBTable.Rows(ix).Item(0).ToString
+                    strLine = strLine & DBTable.Rows(ix).Item(0).ToString
 
                     For iy = 1 To intDBX
                         ' Product codes are normalised to 13 digits. A value of 0 stays a bare
@@ -2590,37 +2569,37 @@ Partial Public Class mFrmSY0761
                             ' SHOHINF relies on NVL in makeSqlForShohinf for this.
                             lngWork = DBTable.Rows(ix).Item(iy)
                             If lngWork = 0 Then
-                                stbWork = stbWork & "," & lngWork
+                                strLine = strLine & "," & lngWork
                             ElseIf lngWork < 10000000 Then
-                                stbWork = stbWork & "," & Format(fncＪＡＮ_Chk_Add(lngWork), "0000000000000")
+                                strLine = strLine & "," & Format(fncＪＡＮ_Chk_Add(lngWork), "0000000000000")
                             Else
-                                stbWork = stbWork & "," & Format(lngWork, "0000000000000")
+                                strLine = strLine & "," & Format(lngWork, "0000000000000")
                             End If
                         ElseIf strFileName = C_strFile_Name_Tanurif AndAlso (DBTable.Columns(iy).ColumnName = "JAN" Or DBTable.Columns(iy).ColumnName = "SHOHINCD") Then
                             lngWork = DBTable.Rows(ix).Item(iy)
                             If lngWork = 0 Then
-                                stbWork = stbWork & "," & lngWork
+                                strLine = strLine & "," & lngWork
                             ElseIf lngWork < 10000000 Then
-                                stbWork = stbWork & "," & Format(fncＪＡＮ_Chk_Add(lngWork), "0000000000000")
+                                strLine = strLine & "," & Format(fncＪＡＮ_Chk_Add(lngWork), "0000000000000")
                             Else
-                                stbWork = stbWork & "," & Format(lngWork, "0000000000000")
+                                strLine = strLine & "," & Format(lngWork, "0000000000000")
                             End If
                         ElseIf strFileName = C_strFile_Name_Shohinf AndAlso (DBTable.Columns(iy).ColumnName = "CD" Or DBTable.Columns(iy).ColumnName = "PLU") Then
                             lngWork = DBTable.Rows(ix).Item(iy)
                             If lngWork = 0 Then
-                                stbWork = stbWork & "," & lngWork
+                                strLine = strLine & "," & lngWork
                             ElseIf lngWork < 10000000 Then
-                                stbWork = stbWork & "," & Format(fncＪＡＮ_Chk_Add(lngWork), "0000000000000")
+                                strLine = strLine & "," & Format(fncＪＡＮ_Chk_Add(lngWork), "0000000000000")
                             Else
-                                stbWork = stbWork & "," & Format(lngWork, "0000000000000")
+                                strLine = strLine & "," & Format(lngWork, "0000000000000")
                             End If
                         Else
-                            stbWork = stbWork & "," & DBTable.Rows(ix).Item(iy).ToString
+                            strLine = strLine & "," & DBTable.Rows(ix).Item(iy).ToString
                         End If
                     Next
-                    stbWork = stbWork & ControlChars.CrLf
+                    strLine = strLine & ControlChars.CrLf
 
-                    stw.Write(stbWork)
+                    stw.Write(strLine)
                     intCnt = intCnt + 1
 
                     Application.DoEvents()
@@ -2631,8 +2610,8 @@ Partial Public Class mFrmSY0761
 
             ' Renaming is the last step, and it throws when NAME.TXT still exists. That is why
             ' SubBackUp moves the old file aside before each export.
-            If File.Exists(strOutput_FileName) Then
-                File.Move(strOutput_FileName, strWork_FileName)
+            If File.Exists(strWork_FileName) Then
+                File.Move(strWork_FileName, strOutput_FileName)
             End If
 
 
@@ -2653,11 +2632,11 @@ Partial Public Class mFrmSY0761
     ''' </summary>
     Private Function makeSqlForKokyakuf() As String
         Dim mstrSQL As String = ""
-        Dim strDate As Long
+        Dim lngDate As Long
 
         ' The date box text has its slashes removed and is converted to a Long, so yyyy/MM/dd
         ' becomes yyyyMMdd. Format then turns it back into yyyy-MM-dd for the literal.
-        strDate = Replace(gFrmプリント範囲.txt日付From.Text, "/", "")
+        lngDate = Replace(gFrmプリント範囲.txt日付From.Text, "/", "")
 
         ' Column mappings: SEX values 1 and 2 are swapped and any other value becomes 3. DMFLG and
         ' MAILFLG are inverted, so 0 becomes 1 and anything else becomes 0. Dates stored as
@@ -2667,7 +2646,7 @@ Partial Public Class mFrmSY0761
         mstrSQL = " SELECT "
 
         '売上処理日付
-        mstrSQL &= "  '" & Format(strDate, "0000-00-00") & "' AS SYORIDATE "
+        mstrSQL &= "  '" & Format(lngDate, "0000-00-00") & "' AS SYORIDATE "
 
         '顧客コード
         mstrSQL &= " ,NVL(CCD       ,0   ) AS CCD "
@@ -2804,13 +2783,13 @@ Partial Public Class mFrmSY0761
     Private Function makeSqlForShohinf() As String
         Dim mstrSQL As String = ""
 
-        Dim strDate As Long
+        Dim lngDate As Long
 
-        strDate = Replace(gFrmプリント範囲.txt日付From.Text, "/", "")
+        lngDate = Replace(gFrmプリント範囲.txt日付From.Text, "/", "")
 
         mstrSQL &= " SELECT "
         '売上処理日付
-        mstrSQL &= "  '" & Format(strDate, "0000-00-00") & "' AS SYORIDATE "
+        mstrSQL &= "  '" & Format(lngDate, "0000-00-00") & "' AS SYORIDATE "
 
 
         '*店舗
@@ -2917,7 +2896,7 @@ Partial Public Class mFrmSY0761
         FncGetKyakurifData = True
         Dim strSortOrderBy As String = "SDATE , TENPO , KYAKU, UTIME, REGNO, DENP , GYO "
         Dim dtbSORTED As DataTable
-        Dim dgvrowview As DataRowView
+        Dim drvRow As DataRowView
         gdtbKyakurif.Clear()
 
         ' The order of these two calls matters. SubOutTableM_To_Kyakurif looks up the receipt
@@ -2936,8 +2915,8 @@ Partial Public Class mFrmSY0761
         dtbSORTED = gdtbKyakurif.Clone
         dtv.Sort = strSortOrderBy
 
-        For Each dgvrowview In dtv
-            dtbSORTED.ImportRow(dgvrowview.Row)
+        For Each drvRow In dtv
+            dtbSORTED.ImportRow(drvRow.Row)
         Next
         gdtbKyakurif.Clear()
         ' The global now points at the sorted table. fncKyakurif reads gdtbKyakurif after this
@@ -3201,7 +3180,7 @@ Partial Public Class mFrmSY0761
 
         Dim strSortOrderBy As String = "SDATE , BUNRUIKBN, TENPO , BUMON "
         Dim dtbSORTED As DataTable
-        Dim dgvrowview As DataRowView
+        Dim drvRow As DataRowView
         gdtbBunurif.Clear()
 
         Call FncGetBunurifDataTenpo()
@@ -3218,8 +3197,8 @@ Partial Public Class mFrmSY0761
         dtbSORTED = gdtbBunurif.Clone
         dtv.Sort = strSortOrderBy
 
-        For Each dgvrowview In dtv
-            dtbSORTED.ImportRow(dgvrowview.Row)
+        For Each drvRow In dtv
+            dtbSORTED.ImportRow(drvRow.Row)
         Next
         gdtbBunurif.Clear()
         gdtbBunurif = dtbSORTED
@@ -3543,7 +3522,7 @@ Partial Public Class mFrmSY0761
         Dim strSortOrderBy As String = "SDATE, TENPO , JAN "
         Dim dtbSORTED As DataTable
         Dim dtv As DataView
-        Dim dgvrowview As DataRowView
+        Dim drvRow As DataRowView
 
         With gFrmモニター明細
 
@@ -3594,8 +3573,8 @@ Partial Public Class mFrmSY0761
             dtbSORTED = gdtbTanurif.Clone
             dtv.Sort = strSortOrderBy
 
-            For Each dgvrowview In dtv
-                dtbSORTED.ImportRow(dgvrowview.Row)
+            For Each drvRow In dtv
+                dtbSORTED.ImportRow(drvRow.Row)
             Next
             gdtbTanurif.Clear()
             gdtbTanurif = dtbSORTED
